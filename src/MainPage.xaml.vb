@@ -51,6 +51,7 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub inkPresenter1_MouseLeftButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
+        inkPresenter1.CaptureMouse()
         ' The stroke is added to the collection before it has points, so it shows and grows as the
         ' mouse moves. A non-null stroke1 marks drawing in progress.
         stroke1 = New Stroke

@@ -1,5 +1,5 @@
-' Stand-in for the browser plug-in, and the start: it shows the buttons, runs the actions read from
-' standard input, then shows the canvas's strokes.
+' Stand-in for the browser plug-in, and the start: shows the buttons, runs the actions on standard input,
+' then shows the strokes.
 Imports System.Windows.Controls
 
 Public Module Host

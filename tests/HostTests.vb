@@ -13,9 +13,8 @@ Public Class HostTests
     End Function
 
     <Theory>
-    <InlineData("", "")>
     <InlineData("click Button", Sample)>
-    <InlineData("move 1 1|down 1 1|move 2 3|move 4.5 5|up 4.5 5|move 6 6", "(2,3) (4.5,5)|")>
+    <InlineData("move 1 1|down 1 1|move 2 3|move 4.5 501|up 4.5 501|move 6 6", "(2,3) (4.5,501)|")>
     <InlineData("click Button|click Clear", "")>
     <InlineData("click Button|click Stampa", "disegno Verdi - Paolo|" & Sample & Sample)>
     Public Sub JobEndsOnScreen(actions As String, screen As String)

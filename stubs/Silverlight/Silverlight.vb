@@ -18,7 +18,7 @@ Public Class Application
             If field IsNot Nothing Then field.SetValue(target, CTypeDynamic(attribute.Value, field.FieldType))
         Next
         For Each child In element.Elements().Where(Function(e) Not e.Name.LocalName.Contains("."))
-            Dim built As UIElement = Activator.CreateInstance(GetType(UIElement).Assembly.GetType("System.Windows.Controls." & child.Name.LocalName))
+            Dim built As UIElement = Activator.CreateInstance(Type.GetType("System.Windows.Controls." & child.Name.LocalName))
             Build(built, child)
             target.Children.Add(built)
         Next
@@ -28,7 +28,7 @@ Public Class Application
         RaiseEvent Startup(Me, New StartupEventArgs)
     End Sub
 
-    ' Runs one action of the user's, then what it queued on the dispatcher.
+    ' Runs a user's action, then what it queued on the dispatcher.
     Public Sub Run(action As Action)
         Try
             action()
@@ -71,6 +71,7 @@ End Class
 Public Class UIElement
     Public Name As String
     Public Width, Height As Double
+    Public Captured As Boolean
     Public ReadOnly Children As New List(Of UIElement)
     Public Event MouseLeftButtonDown(sender As Object, e As Input.MouseButtonEventArgs)
     Public Event MouseLeftButtonUp(sender As Object, e As Input.MouseButtonEventArgs)
@@ -84,12 +85,18 @@ Public Class UIElement
         Return Children.SelectMany(Function(child) child.Elements()).Prepend(Me)
     End Function
 
+    Public Sub CaptureMouse()
+        Captured = True
+    End Sub
+
+    ' Off the element, only a captured mouse is seen; button-up ends the capture.
     Public Sub RaiseMouse(action As String, x As Double, y As Double)
+        If Not Captured AndAlso (x < 0 Or y < 0 Or x > Width Or y > Height) Then Return
         Dim e As New Input.MouseButtonEventArgs With {.StylusDevice = New Input.StylusDevice With {.Point = New Input.StylusPoint(x, y)}}
         Select Case action
             Case "down" : RaiseEvent MouseLeftButtonDown(Me, e)
             Case "move" : RaiseEvent MouseMove(Me, e)
-            Case "up" : RaiseEvent MouseLeftButtonUp(Me, e)
+            Case "up" : Captured = False : RaiseEvent MouseLeftButtonUp(Me, e)
         End Select
     End Sub
 End Class
@@ -182,7 +189,6 @@ Namespace Input
     Public Class StylusDevice
         Public Point As StylusPoint
 
-        ' With no layout, the point is already in relativeTo's space.
         Public Function GetStylusPoints(relativeTo As UIElement) As StylusPointCollection
             Return New StylusPointCollection From {Point}
         End Function
@@ -194,7 +200,6 @@ Namespace Media
         Public Shared ReadOnly Orange As Drawing.Color = Drawing.Color.Orange
     End Class
 
-    ' Nothing is drawn, so a brush keeps no color.
     Public Class SolidColorBrush
         Public Sub New(color As Drawing.Color)
         End Sub
